@@ -159,6 +159,20 @@ Public Class AccountEntity
         Return currentValue.Equals(newValue)
     End Function
 
+    ''' <summary>
+    ''' Masks an account or card number: every character but the last four becomes "*"
+    ''' </summary>
+    Protected Shared Function MaskNumber(ByVal value As String) As String
+        'grab they last 4 characters
+        Dim sLast4 As String = value.Substring(value.Length - 4, 4)
+        'now generate a string to pad the length
+        Dim sAsterisks As String = String.Empty
+        For n As Integer = 0 To (value.Length - 5)
+            sAsterisks += "*"
+        Next
+        Return sAsterisks + sLast4
+    End Function
+
 #End Region
 
 

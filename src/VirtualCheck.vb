@@ -68,14 +68,7 @@ Public Class VirtualCheck
             ' "123456789" gives five asterisks and then "6789". A value of exactly four characters
             ' is kept whole, and fewer than four makes Substring throw.
             If value <> String.Empty Then
-                'grab they last 4 characters
-                Dim sLast4 As String = value.Substring(value.Length - 4, 4)
-                'now generate a string to pad the length
-                Dim sAsterisks As String = String.Empty
-                For n As Integer = 0 To (value.Length - 5)
-                    sAsterisks += "*"
-                Next
-                _maskedAccountNumber = sAsterisks + sLast4
+                _maskedAccountNumber = MaskNumber(value)
             End If
 
             _accountNumber = value
