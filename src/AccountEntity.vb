@@ -78,7 +78,7 @@ Public Class AccountEntity
 
     Public Property CreatedBy() As System.Guid
         Get
-            If Not String.IsNullOrEmpty(System.Threading.Thread.CurrentPrincipal.Identity.Name) Then
+            If Not String.IsNullOrEmpty(System.Threading.Thread.CurrentPrincipal?.Identity?.Name) Then
                 Try
                     Return New Guid(System.Threading.Thread.CurrentPrincipal.Identity.Name)
                 Catch
@@ -103,7 +103,7 @@ Public Class AccountEntity
 
     Public Property UpdatedBy() As System.Guid
         Get
-            If Not String.IsNullOrEmpty(System.Threading.Thread.CurrentPrincipal.Identity.Name) Then
+            If Not String.IsNullOrEmpty(System.Threading.Thread.CurrentPrincipal?.Identity?.Name) Then
                 Try
                     Return (New Guid(System.Threading.Thread.CurrentPrincipal.Identity.Name))
                 Catch
