@@ -116,16 +116,16 @@ Public Class AccountService
                             billDate = New Date(Date.Now.Year + 1, 1, _initialBillDate.Day)
                         Else
 
-                            billDate = New Date(Date.Now.Year, Date.Now.Month + 1, _initialBillDate.Day)
+                            billDate = _initialBillDate.Date.AddMonths(DateDiff(DateInterval.Month, _initialBillDate, Date.Now) + 1)
                         End If
                     ElseIf Date.Now <= _initialBillDate Then
                         billDate = _initialBillDate
 
                     Else
-                        billDate = New Date(Date.Now.Year, Date.Now.Month, _initialBillDate.Day)
+                        billDate = _initialBillDate.Date.AddMonths(DateDiff(DateInterval.Month, _initialBillDate, Date.Now))
                     End If
                 ElseIf Me.Service.BillingCycle = Accounting.Objects.BillingCycle.Quarterly Then
-                    period1 = New Date(Date.Now.Year, _initialBillDate.Month, _initialBillDate.Day)
+                    period1 = _initialBillDate.Date.AddYears(Date.Now.Year - _initialBillDate.Year)
                     period2 = period1.AddMonths(3)
                     period3 = period1.AddMonths(6)
                     period4 = period1.AddMonths(9)
@@ -143,9 +143,9 @@ Public Class AccountService
                 ElseIf Me.Service.BillingCycle = Accounting.Objects.BillingCycle.Yearly Then
                     If Date.Now.Month > _initialBillDate.Month Or (Date.Now.Month = _initialBillDate.Month AndAlso Date.Now.Day > _initialBillDate.Day) Then
 
-                        billDate = New Date(Date.Now.Year + 1, _initialBillDate.Month, _initialBillDate.Day)
+                        billDate = _initialBillDate.Date.AddYears(Date.Now.Year + 1 - _initialBillDate.Year)
                     Else
-                        billDate = New Date(Date.Now.Year, _initialBillDate.Month, _initialBillDate.Day)
+                        billDate = _initialBillDate.Date.AddYears(Date.Now.Year - _initialBillDate.Year)
 
                     End If
                 End If
