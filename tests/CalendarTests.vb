@@ -65,7 +65,7 @@ Public Class CalendarTests
     <Fact>
     Public Sub YearlyServiceBillsOnItsAnniversaryMovedOffWeekendsAndHolidays()
         Dim anniversary As Date = Date.Today.AddDays(10)
-        Assert.Equal(WorkingDayOnOrBefore(anniversary), NewAccountService(BillingCycle.Yearly, anniversary.AddYears(-2)).NextBillDate)
+        Assert.Equal(WorkingDayOnOrBefore(anniversary), NewAccountService(BillingCycle.Yearly, anniversary.AddYears(-4)).NextBillDate)
     End Sub
 
     <Fact>
