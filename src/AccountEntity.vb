@@ -78,6 +78,7 @@ Public Class AccountEntity
 
     Public Property CreatedBy() As System.Guid
         Get
+            If _createdBy <> Guid.Empty Then Return _createdBy
             If Not String.IsNullOrEmpty(System.Threading.Thread.CurrentPrincipal?.Identity?.Name) Then
                 Try
                     Return New Guid(System.Threading.Thread.CurrentPrincipal.Identity.Name)

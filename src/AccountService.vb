@@ -126,6 +126,7 @@ Public Class AccountService
                     End If
                 ElseIf Me.Service.BillingCycle = Accounting.Objects.BillingCycle.Quarterly Then
                     period1 = _initialBillDate.Date.AddYears(Date.Now.Year - _initialBillDate.Year)
+                    If period1 > Date.Now Then period1 = period1.AddYears(-1)
                     period2 = period1.AddMonths(3)
                     period3 = period1.AddMonths(6)
                     period4 = period1.AddMonths(9)

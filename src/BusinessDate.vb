@@ -28,7 +28,7 @@ Public Class BusinessDate
 
         Next
 
-        If numberOfDays = Nothing Then
+        If tsDiff = TimeSpan.Zero Then
             Return Nothing
         Else
             Return New TimeSpan(numberOfDays, tsDiff.Hours, tsDiff.Minutes, tsDiff.Seconds)

@@ -254,12 +254,10 @@ Public Class PaymentMethod
         ' PaymentMethod makes this conversion throw.
         Dim target As PaymentMethod = obj
 
-        ' Billing address and billing contact must both be set on this instance before Equals is
-        ' called.
-        If Not _billingAddress.Equals(target._billingAddress) Then
+        If Not Object.Equals(_billingAddress, target._billingAddress) Then
             Return False
         End If
-        If Not _billingContact.Equals(target._billingContact) Then
+        If Not Object.Equals(_billingContact, target._billingContact) Then
             Return False
         End If
         If Not _creditCard.Equals(target._creditCard) Then

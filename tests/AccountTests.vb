@@ -101,6 +101,8 @@ Public Class AccountTests
             Dim lastSet As Guid = Guid.NewGuid()
             manager.CreatedBy = lastSet
             manager.UpdatedBy = lastSet
+            ' a stored creator stays while another user is signed in
+            Assert.Equal(lastSet, manager.CreatedBy)
             Thread.CurrentPrincipal = New GenericPrincipal(New GenericIdentity("dana"), Nothing)
             Assert.Equal(lastSet, manager.CreatedBy)
             Assert.Equal(lastSet, manager.UpdatedBy)

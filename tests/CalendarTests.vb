@@ -31,6 +31,7 @@ Public Class CalendarTests
         Assert.Equal(4, calendar.Subtract(New Date(2026, 12, 11), New Date(2026, 12, 7)).Days)
         Assert.Equal(5, calendar.Subtract(New Date(2026, 12, 14), New Date(2026, 12, 7)).Days)
         Assert.Equal(-5, calendar.Subtract(New Date(2026, 12, 7), New Date(2026, 12, 14)).Days)
+        Assert.Equal(TimeSpan.FromHours(8), calendar.Subtract(New Date(2026, 12, 7, 17, 0, 0), New Date(2026, 12, 7, 9, 0, 0)))
     End Sub
 
     <Fact>
@@ -66,6 +67,12 @@ Public Class CalendarTests
     Public Sub YearlyServiceBillsOnItsAnniversaryMovedOffWeekendsAndHolidays()
         Dim anniversary As Date = Date.Today.AddDays(10)
         Assert.Equal(WorkingDayOnOrBefore(anniversary), NewAccountService(BillingCycle.Yearly, anniversary.AddYears(-4)).NextBillDate)
+    End Sub
+
+    <Fact>
+    Public Sub QuarterlyServiceBillsWithinTheComingQuarter()
+        ' Before October this year's anniversary is more than a quarter away.
+        Assert.InRange(NewAccountService(BillingCycle.Quarterly, New Date(2020, 12, 31)).NextBillDate, Date.Today.AddDays(-7), Date.Today.AddDays(92))
     End Sub
 
     <Fact>

@@ -49,6 +49,8 @@ Public Class PaymentTests
         Dim payment As PaymentMethod = NewPaymentMethod(NewCard("4111111111111111", 3))
         Assert.True(payment.Equals(NewPaymentMethod(NewCard("4111111111111111", 3))))
         Assert.False(payment.Equals(NewPaymentMethod(NewCard("4111111111112222", 3))))
+        Assert.True(New PaymentMethod().Equals(New PaymentMethod()))
+        Assert.False(New PaymentMethod().Equals(payment))
     End Sub
 
     <Fact>
