@@ -165,7 +165,7 @@ Public Class AccountEntity
     ''' </summary>
     Protected Shared Function MaskNumber(ByVal value As String) As String
         'grab they last 4 characters
-        Dim sLast4 As String = value.Substring(value.Length - 4, 4)
+        Dim sLast4 As String = value.Substring(Math.Max(value.Length - 4, 0))
         'now generate a string to pad the length
         Dim sAsterisks As String = String.Empty
         For n As Integer = 0 To (value.Length - 5)

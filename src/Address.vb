@@ -177,7 +177,7 @@ Public Class Address
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
-        If obj Is Nothing Then Return (False)
+        If Not TypeOf obj Is Address Then Return (False)
         With CType(obj, Address)
             If (Not _line1.Equals(.Line1)) _
             Or (Not _line2.Equals(.Line2)) _

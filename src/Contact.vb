@@ -176,7 +176,7 @@ Public Class Contact
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
 
-        If obj Is Nothing Then Return (False)
+        If Not TypeOf obj Is Contact Then Return (False)
         With CType(obj, Contact)
             If (Not _firstName.Equals(.FirstName)) _
             Or (Not _middleName.Equals(.MiddleName)) _

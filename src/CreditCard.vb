@@ -106,7 +106,7 @@ Public Class CreditCard
 
 #Region " Overrides "
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj Is Nothing Then
+        If Not TypeOf obj Is CreditCard Then
             Return False
         End If
 

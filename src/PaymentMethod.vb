@@ -242,7 +242,7 @@ Public Class PaymentMethod
             Return False
         End If
 
-        If Not Me Is Nothing And obj Is Nothing Then
+        If Not Me Is Nothing And Not TypeOf obj Is PaymentMethod Then
             Return False
         End If
 
@@ -250,8 +250,7 @@ Public Class PaymentMethod
             Return True
         End If
 
-        ' Equals compares contents, not Id, AccountId or GatewayPayerId. An argument that is not a
-        ' PaymentMethod makes this conversion throw.
+        ' Equals compares contents, not Id, AccountId or GatewayPayerId.
         Dim target As PaymentMethod = obj
 
         If Not Object.Equals(_billingAddress, target._billingAddress) Then

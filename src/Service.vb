@@ -205,10 +205,9 @@ Public Class Service
     ''' their other values.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj Is Nothing Then
+        If Not TypeOf obj Is Service Then
             Return False
         Else
-            ' An argument that is not a Service makes this conversion throw.
             Dim target As Service = obj
             If target.Id <> Me.Id Then Return False
         End If

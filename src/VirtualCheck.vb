@@ -65,8 +65,8 @@ Public Class VirtualCheck
         Set(ByVal value As String)
             ' A Nothing value compares equal to String.Empty here, so both skip masking and keep
             ' the previous mask. Otherwise every character but the last four becomes "*":
-            ' "123456789" gives five asterisks and then "6789". A value of exactly four characters
-            ' is kept whole, and fewer than four makes Substring throw.
+            ' "123456789" gives five asterisks and then "6789". A value of four characters
+            ' or fewer is kept whole.
             If value <> String.Empty Then
                 _maskedAccountNumber = MaskNumber(value)
             End If
@@ -112,11 +112,10 @@ Public Class VirtualCheck
 
 #Region " Overrides "
     Public Overrides Function Equals(obj As Object) As Boolean
-        If obj Is Nothing Then
+        If Not TypeOf obj Is VirtualCheck Then
             Return False
         End If
 
-        ' An argument that is not a VirtualCheck makes this conversion throw.
         Dim target As VirtualCheck = obj
         ' A target holding a full account number without "*" never compares equal. Only targets
         ' whose number is empty or masked can match.
