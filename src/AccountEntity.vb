@@ -65,7 +65,7 @@ Public Class AccountEntity
 
     Public Property CreationDate() As System.DateTime
         Get
-            If _creationDate = DateTime.MinValue Or _creationDate = DateTime.MinValue Then
+            If _creationDate = DateTime.MinValue Then
                 Return DateTime.Now
             End If
             Return _creationDate
