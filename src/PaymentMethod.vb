@@ -177,8 +177,7 @@ Public Class PaymentMethod
             ' Always the first day of the expiry month, so ExpMonth 3 gives the first of March of
             ' ExpYear. A month outside 1 to 12 or a year outside 1 to 9999 makes the DateTime
             ' constructor throw.
-            Dim expDate As New DateTime(_creditCard.ExpYear, _creditCard.ExpMonth, 1)
-            Return expDate
+            Return New DateTime(_creditCard.ExpYear, _creditCard.ExpMonth, 1)
         End Get
     End Property
 
